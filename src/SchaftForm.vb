@@ -710,6 +710,7 @@ Public Class SchaftForm
                     z = z + hoehe * 0.01
                 Catch ex As Exception
                     GetSchaftVolSekEfmoR = -1
+                    Exit Do
                 End Try
             Loop
         End If
@@ -889,6 +890,7 @@ Public Class SchaftForm
                     If FlagLaengenZugabe Then bis = bis + hoehe * 0.01
                 Catch ex As Exception
                     stk = -1
+                    Exit Do
                 End Try
             Loop
 

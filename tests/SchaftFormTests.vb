@@ -177,4 +177,15 @@ Public Class SchaftFormTests
         Assert.Equal(Q03, Schaft.Qu03)
     End Sub
 
+    <Fact>
+    Public Sub VolumesWithoutBarkReturnForAnUnknownBarkCode()
+        Dim Schaft As SchaftForm = Baum(10)
+        Dim Vol As Task(Of Single) = Task.Run(Function() Schaft.GetSchaftVolSekEfmoR(29))
+        Assert.True(Vol.Wait(5000))
+        Assert.Equal(-1.0F, Vol.Result)
+        Dim Teil As Task(Of Single) = Task.Run(Function() Schaft.GetSchaftVolSekTeilEfmoR(29, 6, 0, True, True))
+        Assert.True(Teil.Wait(5000))
+        Assert.Equal(-1.0F, Teil.Result)
+    End Sub
+
 End Class
