@@ -90,7 +90,7 @@ Public Class SchaftForm
     ''' Q03, and the result is the modelled ratio of the diameters at H2 and H1 minus the measured
     ''' D2 / D1. It returns 0 when Hoehe_m or D1 is 0, which avoids dividing by zero. With dges &gt;
     ''' 0, x is a height, and the result is the diameter there minus dges. That diameter is
-    ''' bark-free when BaRinde &gt; 0.
+    ''' bark-free when BaRinde &gt; 0, and a bark code that Rinde rejects throws.
     ''' </summary>
     Private Function FnDiff(ByVal x As Single, ByVal dges As Single, ByVal BaRinde As Integer, ByRef neuB As Boolean) As Single
         Dim untenr, df1 As Single
@@ -110,6 +110,7 @@ Public Class SchaftForm
                     DuOR = Rinde.DuOhneRinde_cm(BaRinde, Schaft.Hoehe_m, x, drest)
                     FnDiff = DuOR - dges
                 Catch ex As Exception
+                    Throw
                 End Try
             Else
                 FnDiff = drest - dges
@@ -419,7 +420,7 @@ Public Class SchaftForm
 
     ''' <summary>
     ''' Height in m where the diameter equals DohneRinde_cm; the diameter is bark-free for a bark
-    ''' code above 0. Returns 0 before a successful SetSchaft.
+    ''' code above 0. Returns 0 before a successful SetSchaft; a bark code above 28 throws.
     ''' </summary>
     Public Function GetSchaftHx(ByVal BaCodeRinde As Integer, ByVal DohneRinde_cm As Single) As Single Implements IfvaSchaftform.GetSchaftHx
         Dim flagneu As Boolean
@@ -569,6 +570,7 @@ Public Class SchaftForm
                     KuWert(neuBaum, 7, difu1)
 
                     oBS.Q03 = Q0MI
+                    neuBaum = True
                     KuWert(neuBaum, 7, difu2)
 
                     If (Math.Abs(oBS.D2_cm - difu1) < Math.Abs(oBS.D2_cm - difu2)) Then
@@ -602,6 +604,8 @@ Public Class SchaftForm
         ' as 0.95.
         If oBS.Q03 > 0.95 Then oBS.Q03 = 0.95
         If oBS.Q03 < 0.4 Then oBS.Q03 = 0.4
+        ' Q03 is final, so the caller's next KuWert computes its divisor from it.
+        neuBaum = True
 
     End Sub
 
@@ -2014,6 +2018,7 @@ Public Class SchaftForm
         If Fehler <= 0 Then
             If Schaft.H1_m <= 0 Then Schaft.H1_m = 1.3
             bhd = Schaft.D1_cm
+            Schaft.D005 = 0
             Schaft.Q03 = 0
 
             Call Schaftformberechnung(baForm, FormStufe, bhd, Schaft, dunten, Fehler, neuBaum)
@@ -2028,9 +2033,13 @@ Public Class SchaftForm
                 End If
 
                 Schaft.D1_cm = bhd
+                Schaft.D005 = 0
+                Schaft.Q03 = 0
                 Call Schaftformberechnung(baForm, FormStufe, bhd, Schaft, dunten, Fehler, neuBaum)
             End If
             FlagSetSchaft = True
+        Else
+            FlagSetSchaft = False
         End If
     End Sub
 

@@ -35,7 +35,7 @@ Public Class SchaftFormTests
     End Sub
 
     <Fact>
-    Public Sub SetSchaftBySecondDiameterMeetsItOrFallsBackTo04()
+    Public Sub SetSchaftBySecondDiameterMeetsItOrFallsBackToTheNearerBound()
         Dim Schaft As New SchaftForm
         Dim Fehler As Integer
         Schaft.SetSchaft(1, 36.0F, 1.3F, 27.0F, 9.0F, 28.0F, Fehler)
@@ -43,6 +43,10 @@ Public Class SchaftFormTests
         Assert.Equal(27.0F, Schaft.GetSchaftDx(9.0F), 0)
         Schaft.SetSchaft(1, 36.0F, 1.3F, 3.0F, 9.0F, 28.0F, Fehler)
         Assert.Equal(0.4F, Schaft.Qu03)
+        ' No Q03 meets D2; at 7 m the upper bound gives 30.5 cm and the lower 12.7 cm, so 22 cm is
+        ' nearer the upper one.
+        Schaft.SetSchaft(1, 30.0F, 1.3F, 22.0F, 24.0F, 30.0F, Fehler)
+        Assert.Equal(0.95F, Schaft.Qu03)
     End Sub
 
     <Fact>
@@ -95,6 +99,7 @@ Public Class SchaftFormTests
         Assert.True(Schaft.GetSchaftHx(2, 20) < Hx)
         Assert.Equal(0.0F, Schaft.GetSchaftHx(41))
         Assert.Equal(1.3F, Schaft.GetSchaftHx(40))
+        Assert.Throws(Of IndexOutOfRangeException)(Function() Schaft.GetSchaftHx(29, 20))
     End Sub
 
     <Fact>
@@ -168,13 +173,19 @@ Public Class SchaftFormTests
     End Sub
 
     <Fact>
-    Public Sub SetSchaftAltGivesTheSameQ03AsSetSchaft()
+    Public Sub SetSchaftAltGivesTheSameFormAsSetSchaft()
         Dim Schaft As SchaftForm = Baum(7)
         Dim Q03 As Single = Schaft.Qu03
         Dim Fehler As Integer
         Schaft.SetSchaftAlt(2, 40.0F, 1.3F, 32.0F, 2, 7, 0, 0, 0, Fehler)
         Assert.Equal(0, Fehler)
         Assert.Equal(Q03, Schaft.Qu03)
+        ' Another tree, with D1 measured at 2 m, gets its own D005 and Q03.
+        Dim Anders As New SchaftForm
+        Anders.SetSchaft(2, 30.0F, 2.0F, 25.0F, 2, 7, Fehler)
+        Schaft.SetSchaftAlt(2, 30.0F, 2.0F, 25.0F, 2, 7, 0, 0, 0, Fehler)
+        Assert.Equal(Anders.D005, Schaft.D005)
+        Assert.Equal(Anders.Qu03, Schaft.Qu03)
     End Sub
 
     <Fact>
