@@ -166,7 +166,6 @@ Friend Class FormQ03
 
     '// Returns inverse of STD normal CDF
     Dim SigmaLim As Double
-    Dim Error1 As Integer
     Dim lp As Single
     Dim q As Double
     Dim z As Single
@@ -184,7 +183,6 @@ Friend Class FormQ03
     Dim T4 As Double = 0.0038560100634
 
     SigmaLim = 1.0E-20
-    Error1 = 1
     z = 0.0
 
     lp = p
@@ -192,8 +190,6 @@ Friend Class FormQ03
       lp = 1.0# - lp
     End If
     If (CDbl(lp) >= SigmaLim) Then
-      Error1 = 0
-
       If (lp <> 0.5) Then
         q = System.Math.Sqrt(System.Math.Log(1.0# / (lp * lp)))
         z = CSng(q + ((((q * S4 + S3) * q + S2) * q + S1) * q + S0) / ((((q * T4 + T3) * q + T2) * q + T1) * q + T0))
@@ -215,7 +211,6 @@ Friend Class FormQ03
   ''' </summary>
   Private Function ANorInv_1(ByVal p As Single) As Single
     'Inverse of the standard normal distribution function (rational approximation)
-    Dim EisLim As Integer = 0      '//Error counter
     Dim work2 As Single            '//Temporary workspace
     Dim work3 As Single
 
@@ -236,7 +231,6 @@ Friend Class FormQ03
           ANorInv_1 = -CSng((((2.32121276858 * work3 + 4.85014127135) * work3 + -2.29796479134) * work3 + -2.78718931138) / ((1.63706781897 * work3 + 3.54388924762) * work3 + 1.0#))
         End If
       Else
-        EisLim = 1
         ANorInv_1 = 0.0
       End If
     End If
@@ -252,7 +246,6 @@ Friend Class FormQ03
     Dim a, b, c, dd, e, f, g As Single
     Dim Q03 As Single
     Dim HC1, HC2, HC3, HC4, BHD1, BHD2 As Single
-    Dim Dm1, Dm2 As Single
     Dim tValue As Single
     Dim phi As Single
     Dim ax, ay, ax2, ay2, ZmMe As Single
@@ -265,7 +258,6 @@ Friend Class FormQ03
     c = mEQP(BDATSKNr, 1).Koeff3
     HC1 = mEQP(BDATSKNr, 1).H1
     HC2 = mEQP(BDATSKNr, 1).H2
-    Dm1 = CSng((HC2 + HC1) * 0.5)        'Bezug auf Dm
     BHD1 = mEQP(BDATSKNr, 1).BHD
 
     dd = mEQP(BDATSKNr, 2).Koeff1
@@ -273,7 +265,6 @@ Friend Class FormQ03
     f = mEQP(BDATSKNr, 2).Koeff3
     HC3 = mEQP(BDATSKNr, 2).H1
     HC4 = mEQP(BDATSKNr, 2).H2
-    Dm2 = CSng((HC4 + HC3) * 0.5)          'Bezug auf Dm
     BHD2 = mEQP(BDATSKNr, 2).BHD
 
     phi = mEQP(BDATSKNr, 1).Phi         'Form Variable
@@ -344,7 +335,6 @@ Friend Class FormQ03
     Dim a, b, c, dd, e, f, g As Single
     Dim MwQ03 As Single
     Dim HC1, HC2, HC3, HC4, BHD1, BHD2 As Single
-    Dim Dm1, Dm2 As Single
     Dim tValue As Single
     Dim phi As Single
     Dim ax, ay, ax2, ay2, ZmMe As Single
@@ -357,7 +347,6 @@ Friend Class FormQ03
     c = mEQP(BDATSKNr, 1).Koeff3
     HC1 = mEQP(BDATSKNr, 1).H1
     HC2 = mEQP(BDATSKNr, 1).H2
-    Dm1 = CSng((HC2 + HC1) * 0.5)        'Bezug auf Dm
     BHD1 = mEQP(BDATSKNr, 1).BHD
 
     dd = mEQP(BDATSKNr, 2).Koeff1
@@ -365,7 +354,6 @@ Friend Class FormQ03
     f = mEQP(BDATSKNr, 2).Koeff3
     HC3 = mEQP(BDATSKNr, 2).H1
     HC4 = mEQP(BDATSKNr, 2).H2
-    Dm2 = CSng((HC4 + HC3) * 0.5)          'Bezug auf Dm
     BHD2 = mEQP(BDATSKNr, 2).BHD
 
     phi = mEQP(BDATSKNr, 1).Phi         'Form Variable

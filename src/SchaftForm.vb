@@ -61,8 +61,6 @@ Public Class SchaftForm
     ''' </summary>
     Private Function FnBisekt(ByVal x As Single, ByVal xkn(,) As Single, ByVal iu As Integer, ByVal io As Integer) As Integer
         Dim front, back, dichte As Integer
-        Dim i As Integer
-        Dim difu, o, difo, interv As Integer
 
         front = iu
         back = io
@@ -93,9 +91,7 @@ Public Class SchaftForm
     ''' bark-free when BaRinde &gt; 0, and a bark code that Rinde rejects throws.
     ''' </summary>
     Private Function FnDiff(ByVal x As Single, ByVal dges As Single, ByVal BaRinde As Integer, ByRef neuB As Boolean) As Single
-        Dim untenr, df1 As Single
         Dim drest As Single
-        Dim obenr, df2 As Single
         Dim DuOR As Single
 
         If (dges <= 0) Then
@@ -213,11 +209,10 @@ Public Class SchaftForm
     ''' t = 1 of the last segment, which keeps the bisection away from the end knots.
     ''' </summary>
     Private Function FnSpline(ByVal x As Single, ByVal nk() As Integer, ByVal xkno(,) As Single, ByVal b(,,) As Single) As Single
-        Dim eps, spliw, hrel, hrel1 As Single
+        Dim eps, spliw, hrel1 As Single
         Dim bafaxr, sektnr As Integer
         Dim i As Single
-        Dim front, back, dichte As Integer
-        Dim dx1h, dx2h, difu, o, difo, interv As Integer
+        Dim front, back As Integer
         Dim flagf As Boolean
 
 
@@ -269,7 +264,7 @@ Public Class SchaftForm
     ''' diameter is bark-free when BaRinde &gt; 0.
     ''' </summary>
     Private Sub Hoehen(ByVal dges_cm As Single, ByVal BaRinde As Integer, ByRef neuB As Boolean, ByRef hoehe_m As Single)
-        Dim eps, unten, oben, untenr, obenr, zeile, stopp As Single
+        Dim unten, oben, untenr, obenr As Single
         Dim fehler As Integer
 
         ' A target wider than D1 lies below H1, where the curve is not searched. 1 m is returned
@@ -308,7 +303,7 @@ Public Class SchaftForm
     ''' at H1 and D1 = 30 cm give 0.56 / 0.80 * 30 = 21 cm.
     ''' </summary>
     Private Sub KuWert(ByRef Neu As Boolean, ByVal hoehe_m As Single, ByRef kw As Single)
-        Dim hrel, h1z, dufu, dgdur As Single
+        Dim hrel, h1z, dufu As Single
 
         h1z = 1
 
@@ -355,7 +350,6 @@ Public Class SchaftForm
         ' epsi is in the unit of x: metres when Hoehen searches a height, form-quotient units when
         ' Schaftformberechnung searches Q03.
         Dim epsi As Single = 0.01
-        Dim xzw As Single
         Dim indi As Integer
         Dim imax As Integer = 20
 
@@ -450,7 +444,6 @@ Public Class SchaftForm
                           ByVal FormStufe As Integer,
                           ByRef Fehler As Integer) Implements IfvaSchaftform.SetSchaft
         Dim d2, h2 As Single
-        Dim S03 As Single
 
         ' Each call starts a new Baumschaft, so values set through Qu03 or D005 before it are
         ' dropped.
@@ -475,7 +468,6 @@ Public Class SchaftForm
                           ByVal Q03ein As Single,
                           ByRef Fehler As Integer) Implements IfvaSchaftform.SetSchaft
         Dim d2, h2 As Single
-        Dim S03 As Single
         Dim baForm As Integer
         Dim FormStufe As Integer
 
@@ -528,7 +520,7 @@ Public Class SchaftForm
                                      ByRef hdu As Single,
                                      ByRef Fehler As Integer,
                                      ByRef neuBaum As Boolean)
-        Dim dufu1, dufu2, difu1, difu2, dpunkt, qp1, qp2 As Single
+        Dim dufu1, dufu2, difu1, difu2, dpunkt As Single
         Dim ifehl As Integer
 
         hdu = oBS.H1_m
@@ -625,7 +617,7 @@ Public Class SchaftForm
     ''' successful SetSchaft, and 0 when the top height lies at or below the start.
     ''' </summary>
     Public Function GetSchaftVolSekEfmmR(ByVal ZopfDurchmesser_cmmR As Single, ByVal LaengeXHolz_m As Single) As Single Implements IfvaSchaftform.GetSchaftVolSekEfmmR
-        Dim d, fl, z, stk, dx, dqu As Single
+        Dim d, z, stk, dx, dqu As Single
         Dim neu As Boolean
 
         If FlagSetSchaft Then
@@ -681,9 +673,8 @@ Public Class SchaftForm
     ''' </summary>
     Public Function GetSchaftVolSekEfmoR(ByVal BaCodeRinde As Integer, ByVal ZopfDurchmesser_cmmR As Single, ByVal LaengeXHolz_m As Single) As Single _
             Implements IfvaSchaftform.GetSchaftVolSekEfmoR
-        Dim dufu, duohne, z, stk, dx, dqu, hoehe As Single
+        Dim dufu, duohne, z, dx, hoehe As Single
         Dim neu As Boolean
-        Dim ifehl As Integer
 
         ' -1 remains while FlagSetSchaft is False; otherwise the sum starts at 0.
         GetSchaftVolSekEfmoR = (-1)
@@ -749,7 +740,7 @@ Public Class SchaftForm
     ''' </summary>
     Public Function GetSchaftVolSekVfm(ByVal Derbholzgrenze_cmmR As Single) As Single Implements IfvaSchaftform.GetSchaftVolSekVfm
         Dim d, z, stk, dx, [let] As Single
-        Dim neu, flagf As Boolean
+        Dim neu As Boolean
         Dim du005 As Single
 
         GetSchaftVolSekVfm = (-1)
@@ -758,7 +749,6 @@ Public Class SchaftForm
             If Schaft.Hoehe_m > 0 Then
                 If du005 = 0 Then du005 = 7
                 smHurel = 1 - Schaft.H1_m / Schaft.Hoehe_m
-                flagf = 1
                 neu = True
                 Call Hoehen(du005, 0, neu, dx)
                 stk = 0
@@ -825,7 +815,7 @@ Public Class SchaftForm
     ''' m: sections of 2, 2 and 1.96 m are counted (5.96 m), ending at 6.0196 m.
     ''' </summary>
     Public Function GetSchaftVolSekTeilEfmmR(ByVal EndHoehe_m As Single, ByVal AnfangsHoehe_m As Single, ByVal FlagLaengenZugabe As Boolean, ByVal FlagWaldRundung As Boolean) As Single Implements IfvaSchaftform.GetSchaftVolSekTeilEfmmR
-        Dim d, fl, z, bis, stk, dx, dqu As Single
+        Dim d, z, bis, stk, dqu As Single
         Dim neu As Boolean
 
         If FlagSetSchaft Then
@@ -862,16 +852,14 @@ Public Class SchaftForm
     ''' BaCodeRinde. Returns -1 before a successful SetSchaft.
     ''' </summary>
     Public Function GetSchaftVolSekTeilEfmoR(ByVal BaCodeRinde As Integer, ByVal EndHoehe_m As Single, ByVal AnfangsHoehe_m As Single, ByVal FlagLaengenZugabe As Boolean, ByVal FlagWaldRundung As Boolean) As Single Implements IfvaSchaftform.GetSchaftVolSekTeilEfmoR
-        Dim dufu, duohne, z, von, bis, stk, dx, dqu, hoehe As Single
+        Dim dufu, duohne, z, bis, stk, hoehe As Single
         Dim neu As Boolean
-        Dim ifehl As Integer
 
         GetSchaftVolSekTeilEfmoR = (-1)
         If FlagSetSchaft Then
             smHurel = 1 - Schaft.H1_m / Schaft.Hoehe_m
             neu = True
 
-            ifehl = 0
             z = EndHoehe_m
 
             stk = 0
