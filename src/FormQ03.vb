@@ -189,7 +189,7 @@ Friend Class FormQ03
     If (lp > 0.5) Then
       lp = 1.0# - lp
     End If
-    If (CDbl(lp) >= SigmaLim) Then
+    If (lp >= SigmaLim) Then
       If (lp <> 0.5) Then
         q = System.Math.Sqrt(System.Math.Log(1.0# / (lp * lp)))
         z = CSng(q + ((((q * S4 + S3) * q + S2) * q + S1) * q + S0) / ((((q * T4 + T3) * q + T2) * q + T1) * q + T0))
@@ -283,10 +283,10 @@ Friend Class FormQ03
     Q03 = CSng(ay * ay2 * ((BHD2 ^ phi) - (BHD1 ^ phi)) / (ay2 * ((BHD2 ^ phi) - (D ^ phi)) + ay * ((D ^ phi) - (BHD1 ^ phi))))
     ' Clamping to 0..1 keeps the expected value a valid quotient before it feeds the stdev curve.
     If Q03 < 0 Then
-      Q03 = CSng(0.0#)
+      Q03 = 0
     End If
     If Q03 > 1 Then
-      Q03 = CSng(1.0#)
+      Q03 = 1
     End If
     MwQ03BWI = Q03               'Erwartungswert von q3 für BWI, D, H
     a = SQP(BDATSKNr, 1)
@@ -308,19 +308,19 @@ Friend Class FormQ03
     ' Probabilities outside 0.001..0.999 fall back to 0.5, so the percentile equals the expected
     ' value.
     If g < EisLim Then
-      g = CSng(0.5)
+      g = 0.5
     End If
     If g > 1 - EisLim Then
-      g = CSng(0.5)
+      g = 0.5
     End If
     ' The normal tails run past both ends, so the quantile is clipped to 0..1 below.
     ay = CDFNORMInv(Q03, ZmMe, g)          'Quantil der Größe q
     MwQ03BWIPct = ay
     If MwQ03BWIPct > 1 Then
-      MwQ03BWIPct = CSng(1.0#)
+      MwQ03BWIPct = 1
     End If
     If MwQ03BWIPct < 0 Then
-      MwQ03BWIPct = CSng(0.0#)
+      MwQ03BWIPct = 0
     End If
   End Sub
 
@@ -364,10 +364,10 @@ Friend Class FormQ03
     ay2 = CSng((dd + (e - dd) * (1 - ((e - f) / (f - dd)) ^ ax2) / (1 - ((e - f) / (f - dd)) ^ 2)))
     MwQ03 = CSng(ay * ay2 * ((BHD2 ^ phi) - (BHD1 ^ phi)) / (ay2 * ((BHD2 ^ phi) - (D ^ phi)) + ay * ((D ^ phi) - (BHD1 ^ phi))))
     If MwQ03 < 0 Then
-      MwQ03 = CSng(0.0#)
+      MwQ03 = 0
     End If
     If MwQ03 > 1 Then
-      MwQ03 = CSng(1.0#)
+      MwQ03 = 1
     End If
     MwQ03BWI = MwQ03               'Erwartungswert von q3 für BWI, D, H
     a = SQP(BDATSKNr, 1)
@@ -384,9 +384,9 @@ Friend Class FormQ03
     ' Quotients within 0.001 of either bound map straight to probability 0 or 1, without the
     ' normal function.
     If Q03 < EisLim Then
-      PctQ03BWI = CSng(0.0#)
+      PctQ03BWI = 0
     ElseIf Q03 > 1 - EisLim Then
-      PctQ03BWI = CSng(1.0#)
+      PctQ03BWI = 1
     Else
       ay = Q03
       g = CDFNORM(MwQ03, ZmMe, ay)             'Verteilungsfunktion der Normalverteilung
@@ -419,7 +419,7 @@ Friend Class FormQ03
     If CDFx <= 0.0001 Then
       p = -999999.0#
     ElseIf CDFx > 0.9999 Then
-      p = CSng(999999.0#)
+      p = 999999.0#
     Else
       q = ANorInv(CDFx)
       p = CSng((MW + q * StDev))
@@ -442,8 +442,8 @@ Friend Class FormQ03
 
     Formzahl = Q03Funktion(BaCodeForm, BHD_cm, Hoehe_m)
 
-    If FormigkeitStufe = 0 Then FormigkeitStufe = CInt(Int(10.0#))
-    If FormigkeitStufe <> Int(10.0#) Then
+    If FormigkeitStufe = 0 Then FormigkeitStufe = 10
+    If FormigkeitStufe <> 10 Then
       QuantilFormzahl = CType(FormStufeMitte(FormigkeitStufe), Single)
       Call BDATMwQ03BWI(BaCodeForm, BHD_cm, Hoehe_m, QuantilFormzahl, MittelwertFormzahl, StandardabweichungFormzahl, Formzahl)
     End If
@@ -492,7 +492,7 @@ Friend Class FormQ03
   ''' </summary>
   Public Function GetFormstufe(ByVal Formzahl As Single) As Integer Implements IfvaFormQ03.GetFormstufe
     Dim i As Integer
-    For i = 1 To CType(Obergrenze.GetUpperBound(0), Integer)
+    For i = 1 To Obergrenze.GetUpperBound(0)
       If Formzahl <= Obergrenze(i) Then Exit For
     Next i
     If i > Obergrenze.GetUpperBound(0) Then i = Obergrenze.GetUpperBound(0)
@@ -581,189 +581,189 @@ Friend Class FormQ03
     FormStufeMitte(NFormStufe) = 0.95
     Obergrenze(NFormStufe) = 1
 
-    mEQP(1, 1).BHD = CSng(20.0#)
-    mEQP(1, 1).H1 = CSng(10.0#)
-    mEQP(1, 1).H2 = CSng(50.0#)
-    mEQP(1, 1).Koeff1 = CSng(0.65)
-    mEQP(1, 1).Koeff2 = CSng(0.875)
-    mEQP(1, 1).Koeff3 = CSng(0.85)
-    mEQP(1, 1).Phi = CSng(0.25)
+    mEQP(1, 1).BHD = 20
+    mEQP(1, 1).H1 = 10
+    mEQP(1, 1).H2 = 50
+    mEQP(1, 1).Koeff1 = 0.65
+    mEQP(1, 1).Koeff2 = 0.875
+    mEQP(1, 1).Koeff3 = 0.85
+    mEQP(1, 1).Phi = 0.25
 
-    mEQP(1, 2).BHD = CSng(55.0#)
-    mEQP(1, 2).H1 = CSng(10.0#)
-    mEQP(1, 2).H2 = CSng(50.0#)
-    mEQP(1, 2).Koeff1 = CSng(0.525)
-    mEQP(1, 2).Koeff2 = CSng(0.86)
-    mEQP(1, 2).Koeff3 = CSng(0.775)
-    mEQP(1, 2).Phi = CSng(0.0#)
+    mEQP(1, 2).BHD = 55
+    mEQP(1, 2).H1 = 10
+    mEQP(1, 2).H2 = 50
+    mEQP(1, 2).Koeff1 = 0.525
+    mEQP(1, 2).Koeff2 = 0.86
+    mEQP(1, 2).Koeff3 = 0.775
+    mEQP(1, 2).Phi = 0
 
-    mEQP(2, 1).BHD = CSng(20.0#)
-    mEQP(2, 1).H1 = CSng(10.0#)
-    mEQP(2, 1).H2 = CSng(50.0#)
-    mEQP(2, 1).Koeff1 = CSng(0.75)
-    mEQP(2, 1).Koeff2 = CSng(0.95)
-    mEQP(2, 1).Koeff3 = CSng(0.86)
-    mEQP(2, 1).Phi = CSng(0.5)
+    mEQP(2, 1).BHD = 20
+    mEQP(2, 1).H1 = 10
+    mEQP(2, 1).H2 = 50
+    mEQP(2, 1).Koeff1 = 0.75
+    mEQP(2, 1).Koeff2 = 0.95
+    mEQP(2, 1).Koeff3 = 0.86
+    mEQP(2, 1).Phi = 0.5
 
-    mEQP(2, 2).BHD = CSng(70.0#)
-    mEQP(2, 2).H1 = CSng(10.0#)
-    mEQP(2, 2).H2 = CSng(50.0#)
-    mEQP(2, 2).Koeff1 = CSng(0.67)
-    mEQP(2, 2).Koeff2 = CSng(0.875)
-    mEQP(2, 2).Koeff3 = CSng(0.78)
-    mEQP(2, 2).Phi = CSng(0.0#)
+    mEQP(2, 2).BHD = 70
+    mEQP(2, 2).H1 = 10
+    mEQP(2, 2).H2 = 50
+    mEQP(2, 2).Koeff1 = 0.67
+    mEQP(2, 2).Koeff2 = 0.875
+    mEQP(2, 2).Koeff3 = 0.78
+    mEQP(2, 2).Phi = 0
 
-    mEQP(3, 1).BHD = CSng(20.0#)
-    mEQP(3, 1).H1 = CSng(10.0#)
-    mEQP(3, 1).H2 = CSng(50.0#)
-    mEQP(3, 1).Koeff1 = CSng(0.65)
-    mEQP(3, 1).Koeff2 = CSng(0.925)
-    mEQP(3, 1).Koeff3 = CSng(0.86)
-    mEQP(3, 1).Phi = CSng(0.3)
+    mEQP(3, 1).BHD = 20
+    mEQP(3, 1).H1 = 10
+    mEQP(3, 1).H2 = 50
+    mEQP(3, 1).Koeff1 = 0.65
+    mEQP(3, 1).Koeff2 = 0.925
+    mEQP(3, 1).Koeff3 = 0.86
+    mEQP(3, 1).Phi = 0.3
 
-    mEQP(3, 2).BHD = CSng(70.0#)
-    mEQP(3, 2).H1 = CSng(10.0#)
-    mEQP(3, 2).H2 = CSng(50.0#)
-    mEQP(3, 2).Koeff1 = CSng(0.5)
-    mEQP(3, 2).Koeff2 = CSng(0.825)
-    mEQP(3, 2).Koeff3 = CSng(0.7)
-    mEQP(3, 2).Phi = CSng(0.0#)
+    mEQP(3, 2).BHD = 70
+    mEQP(3, 2).H1 = 10
+    mEQP(3, 2).H2 = 50
+    mEQP(3, 2).Koeff1 = 0.5
+    mEQP(3, 2).Koeff2 = 0.825
+    mEQP(3, 2).Koeff3 = 0.7
+    mEQP(3, 2).Phi = 0
 
-    mEQP(4, 1).BHD = CSng(20.0#)
-    mEQP(4, 1).H1 = CSng(10.0#)
-    mEQP(4, 1).H2 = CSng(50.0#)
-    mEQP(4, 1).Koeff1 = CSng(0.7)
-    mEQP(4, 1).Koeff2 = CSng(0.8)
-    mEQP(4, 1).Koeff3 = CSng(0.77)
-    mEQP(4, 1).Phi = CSng(0.25)
+    mEQP(4, 1).BHD = 20
+    mEQP(4, 1).H1 = 10
+    mEQP(4, 1).H2 = 50
+    mEQP(4, 1).Koeff1 = 0.7
+    mEQP(4, 1).Koeff2 = 0.8
+    mEQP(4, 1).Koeff3 = 0.77
+    mEQP(4, 1).Phi = 0.25
 
-    mEQP(4, 2).BHD = CSng(50.0#)
-    mEQP(4, 2).H1 = CSng(10.0#)
-    mEQP(4, 2).H2 = CSng(50.0#)
-    mEQP(4, 2).Koeff1 = CSng(0.7)
-    mEQP(4, 2).Koeff2 = CSng(0.79)
-    mEQP(4, 2).Koeff3 = CSng(0.77)
-    mEQP(4, 2).Phi = CSng(0.0#)
+    mEQP(4, 2).BHD = 50
+    mEQP(4, 2).H1 = 10
+    mEQP(4, 2).H2 = 50
+    mEQP(4, 2).Koeff1 = 0.7
+    mEQP(4, 2).Koeff2 = 0.79
+    mEQP(4, 2).Koeff3 = 0.77
+    mEQP(4, 2).Phi = 0
 
-    mEQP(5, 1).BHD = CSng(20.0#)
-    mEQP(5, 1).H1 = CSng(10.0#)
-    mEQP(5, 1).H2 = CSng(50.0#)
-    mEQP(5, 1).Koeff1 = CSng(0.725)
-    mEQP(5, 1).Koeff2 = CSng(0.95)
-    mEQP(5, 1).Koeff3 = CSng(0.875)
-    mEQP(5, 1).Phi = CSng(0.5)
+    mEQP(5, 1).BHD = 20
+    mEQP(5, 1).H1 = 10
+    mEQP(5, 1).H2 = 50
+    mEQP(5, 1).Koeff1 = 0.725
+    mEQP(5, 1).Koeff2 = 0.95
+    mEQP(5, 1).Koeff3 = 0.875
+    mEQP(5, 1).Phi = 0.5
 
-    mEQP(5, 2).BHD = CSng(60.0#)
-    mEQP(5, 2).H1 = CSng(10.0#)
-    mEQP(5, 2).H2 = CSng(50.0#)
-    mEQP(5, 2).Koeff1 = CSng(0.63)
-    mEQP(5, 2).Koeff2 = CSng(0.875)
-    mEQP(5, 2).Koeff3 = CSng(0.75)
-    mEQP(5, 2).Phi = CSng(0.0#)
+    mEQP(5, 2).BHD = 60
+    mEQP(5, 2).H1 = 10
+    mEQP(5, 2).H2 = 50
+    mEQP(5, 2).Koeff1 = 0.63
+    mEQP(5, 2).Koeff2 = 0.875
+    mEQP(5, 2).Koeff3 = 0.75
+    mEQP(5, 2).Phi = 0
 
-    mEQP(6, 1).BHD = CSng(20.0#)
-    mEQP(6, 1).H1 = CSng(10.0#)
-    mEQP(6, 1).H2 = CSng(50.0#)
-    mEQP(6, 1).Koeff1 = CSng(0.7)
-    mEQP(6, 1).Koeff2 = CSng(0.9)
-    mEQP(6, 1).Koeff3 = CSng(0.83)
-    mEQP(6, 1).Phi = CSng(0.75)
+    mEQP(6, 1).BHD = 20
+    mEQP(6, 1).H1 = 10
+    mEQP(6, 1).H2 = 50
+    mEQP(6, 1).Koeff1 = 0.7
+    mEQP(6, 1).Koeff2 = 0.9
+    mEQP(6, 1).Koeff3 = 0.83
+    mEQP(6, 1).Phi = 0.75
 
-    mEQP(6, 2).BHD = CSng(60.0#)
-    mEQP(6, 2).H1 = CSng(10.0#)
-    mEQP(6, 2).H2 = CSng(50.0#)
-    mEQP(6, 2).Koeff1 = CSng(0.65)
-    mEQP(6, 2).Koeff2 = CSng(0.87)
-    mEQP(6, 2).Koeff3 = CSng(0.82)
-    mEQP(6, 2).Phi = CSng(0.0#)
+    mEQP(6, 2).BHD = 60
+    mEQP(6, 2).H1 = 10
+    mEQP(6, 2).H2 = 50
+    mEQP(6, 2).Koeff1 = 0.65
+    mEQP(6, 2).Koeff2 = 0.87
+    mEQP(6, 2).Koeff3 = 0.82
+    mEQP(6, 2).Phi = 0
 
-    mEQP(7, 1).BHD = CSng(20.0#)
-    mEQP(7, 1).H1 = CSng(10.0#)
-    mEQP(7, 1).H2 = CSng(50.0#)
-    mEQP(7, 1).Koeff1 = CSng(0.7)
-    mEQP(7, 1).Koeff2 = CSng(0.85)
-    mEQP(7, 1).Koeff3 = CSng(0.84)
-    mEQP(7, 1).Phi = CSng(0.75)
+    mEQP(7, 1).BHD = 20
+    mEQP(7, 1).H1 = 10
+    mEQP(7, 1).H2 = 50
+    mEQP(7, 1).Koeff1 = 0.7
+    mEQP(7, 1).Koeff2 = 0.85
+    mEQP(7, 1).Koeff3 = 0.84
+    mEQP(7, 1).Phi = 0.75
 
-    mEQP(7, 2).BHD = CSng(60.0#)
-    mEQP(7, 2).H1 = CSng(10.0#)
-    mEQP(7, 2).H2 = CSng(50.0#)
-    mEQP(7, 2).Koeff1 = CSng(0.675)
-    mEQP(7, 2).Koeff2 = CSng(0.84)
-    mEQP(7, 2).Koeff3 = CSng(0.825)
-    mEQP(7, 2).Phi = CSng(0.0#)
+    mEQP(7, 2).BHD = 60
+    mEQP(7, 2).H1 = 10
+    mEQP(7, 2).H2 = 50
+    mEQP(7, 2).Koeff1 = 0.675
+    mEQP(7, 2).Koeff2 = 0.84
+    mEQP(7, 2).Koeff3 = 0.825
+    mEQP(7, 2).Phi = 0
 
-    mEQP(8, 1).BHD = CSng(20.0#)
-    mEQP(8, 1).H1 = CSng(10.0#)
-    mEQP(8, 1).H2 = CSng(50.0#)
-    mEQP(8, 1).Koeff1 = CSng(0.775)
-    mEQP(8, 1).Koeff2 = CSng(0.85)
-    mEQP(8, 1).Koeff3 = CSng(0.81)
-    mEQP(8, 1).Phi = CSng(1.0#)
+    mEQP(8, 1).BHD = 20
+    mEQP(8, 1).H1 = 10
+    mEQP(8, 1).H2 = 50
+    mEQP(8, 1).Koeff1 = 0.775
+    mEQP(8, 1).Koeff2 = 0.85
+    mEQP(8, 1).Koeff3 = 0.81
+    mEQP(8, 1).Phi = 1
 
-    mEQP(8, 2).BHD = CSng(60.0#)
-    mEQP(8, 2).H1 = CSng(10.0#)
-    mEQP(8, 2).H2 = CSng(50.0#)
-    mEQP(8, 2).Koeff1 = CSng(0.725)
-    mEQP(8, 2).Koeff2 = CSng(0.8)
-    mEQP(8, 2).Koeff3 = CSng(0.76)
-    mEQP(8, 2).Phi = CSng(0.0#)
+    mEQP(8, 2).BHD = 60
+    mEQP(8, 2).H1 = 10
+    mEQP(8, 2).H2 = 50
+    mEQP(8, 2).Koeff1 = 0.725
+    mEQP(8, 2).Koeff2 = 0.8
+    mEQP(8, 2).Koeff3 = 0.76
+    mEQP(8, 2).Phi = 0
 
-    SQP(1, 1) = CSng(0.5)
-    SQP(1, 2) = CSng(0.75)
-    SQP(1, 3) = CSng(1.0#)
-    SQP(1, 4) = CSng(0.25)
-    SQP(1, 5) = CSng(0.07)
-    SQP(1, 6) = CSng(0.0#)
+    SQP(1, 1) = 0.5
+    SQP(1, 2) = 0.75
+    SQP(1, 3) = 1
+    SQP(1, 4) = 0.25
+    SQP(1, 5) = 0.07
+    SQP(1, 6) = 0
 
-    SQP(2, 1) = CSng(0.5)
-    SQP(2, 2) = CSng(0.75)
-    SQP(2, 3) = CSng(1.0#)
-    SQP(2, 4) = CSng(0.25)
-    SQP(2, 5) = CSng(0.08)
-    SQP(2, 6) = CSng(0.0#)
+    SQP(2, 1) = 0.5
+    SQP(2, 2) = 0.75
+    SQP(2, 3) = 1
+    SQP(2, 4) = 0.25
+    SQP(2, 5) = 0.08
+    SQP(2, 6) = 0
 
-    SQP(3, 1) = CSng(0.5)
-    SQP(3, 2) = CSng(0.75)
-    SQP(3, 3) = CSng(1.0#)
-    SQP(3, 4) = CSng(0.25)
-    SQP(3, 5) = CSng(0.06)
-    SQP(3, 6) = CSng(0.0#)
+    SQP(3, 1) = 0.5
+    SQP(3, 2) = 0.75
+    SQP(3, 3) = 1
+    SQP(3, 4) = 0.25
+    SQP(3, 5) = 0.06
+    SQP(3, 6) = 0
 
-    SQP(4, 1) = CSng(0.5)
-    SQP(4, 2) = CSng(0.75)
-    SQP(4, 3) = CSng(1.0#)
-    SQP(4, 4) = CSng(0.3)
-    SQP(4, 5) = CSng(0.055)
-    SQP(4, 6) = CSng(0.0#)
+    SQP(4, 1) = 0.5
+    SQP(4, 2) = 0.75
+    SQP(4, 3) = 1
+    SQP(4, 4) = 0.3
+    SQP(4, 5) = 0.055
+    SQP(4, 6) = 0
 
-    SQP(5, 1) = CSng(0.5)
-    SQP(5, 2) = CSng(0.75)
-    SQP(5, 3) = CSng(1.0#)
-    SQP(5, 4) = CSng(0.2)
-    SQP(5, 5) = CSng(0.06)
-    SQP(5, 6) = CSng(0.0#)
+    SQP(5, 1) = 0.5
+    SQP(5, 2) = 0.75
+    SQP(5, 3) = 1
+    SQP(5, 4) = 0.2
+    SQP(5, 5) = 0.06
+    SQP(5, 6) = 0
 
-    SQP(6, 1) = CSng(0.5)
-    SQP(6, 2) = CSng(0.75)
-    SQP(6, 3) = CSng(1.0#)
-    SQP(6, 4) = CSng(0.3)
-    SQP(6, 5) = CSng(0.09)
-    SQP(6, 6) = CSng(0.0#)
+    SQP(6, 1) = 0.5
+    SQP(6, 2) = 0.75
+    SQP(6, 3) = 1
+    SQP(6, 4) = 0.3
+    SQP(6, 5) = 0.09
+    SQP(6, 6) = 0
 
-    SQP(7, 1) = CSng(0.5)
-    SQP(7, 2) = CSng(0.8)
-    SQP(7, 3) = CSng(1.0#)
-    SQP(7, 4) = CSng(0.25)
-    SQP(7, 5) = CSng(0.07)
-    SQP(7, 6) = CSng(0.0#)
+    SQP(7, 1) = 0.5
+    SQP(7, 2) = 0.8
+    SQP(7, 3) = 1
+    SQP(7, 4) = 0.25
+    SQP(7, 5) = 0.07
+    SQP(7, 6) = 0
 
-    SQP(8, 1) = CSng(0.5)
-    SQP(8, 2) = CSng(0.8)
-    SQP(8, 3) = CSng(1.0#)
-    SQP(8, 4) = CSng(0.03001)
-    SQP(8, 5) = CSng(0.03)
-    SQP(8, 6) = CSng(0.02999)
+    SQP(8, 1) = 0.5
+    SQP(8, 2) = 0.8
+    SQP(8, 3) = 1
+    SQP(8, 4) = 0.03001
+    SQP(8, 5) = 0.03
+    SQP(8, 6) = 0.02999
 
   End Sub
 
