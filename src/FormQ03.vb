@@ -12,9 +12,9 @@ Friend Class FormQ03
   ''' Index 0 of these three arrays is never read; classes run 1..NFormStufe. Midpoints step by 0.05
   ''' from 0.05 to 0.95. Each upper bound is 0.025 above its midpoint, and the last is 1.
   ''' </summary>
-  Private FormStufeMitte(19) As Object
-  Private FormStufe(19) As Object
-  Private Obergrenze(19) As Object
+  Private FormStufeMitte(NFormStufe) As Object
+  Private FormStufe(NFormStufe) As Object
+  Private Obergrenze(NFormStufe) As Object
   ''' <summary>
   ''' Rows are groups 1..8. Columns 1..3 are quotient points and columns 4..6 are the stdevs at
   ''' those points.

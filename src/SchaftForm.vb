@@ -636,8 +636,8 @@ Public Class SchaftForm
 
             Do While z < dx
                 d = dx - z
-                If (d > 2) Then
-                    d = 2
+                If (d > SEKTIONSLAENGE) Then
+                    d = SEKTIONSLAENGE
                 End If
 
                 Call KuWert(neu, z + d * 0.5, dqu)
@@ -690,8 +690,8 @@ Public Class SchaftForm
 
             Do While z < dx
                 hoehe = dx - z
-                If (hoehe > 2) Then
-                    hoehe = 2
+                If (hoehe > SEKTIONSLAENGE) Then
+                    hoehe = SEKTIONSLAENGE
                 End If
 
                 Call KuWert(neu, z + hoehe * 0.5, dufu)
@@ -755,7 +755,7 @@ Public Class SchaftForm
                 z = 0
                 Do While z < dx
                     d = dx - z
-                    If (d > 2) Then d = 2
+                    If (d > SEKTIONSLAENGE) Then d = SEKTIONSLAENGE
 
                     Call KuWert(neu, z + d * 0.5, [let])
                     stk = stk + [let] * [let] * d * Math.PI / 40000.0
@@ -829,8 +829,8 @@ Public Class SchaftForm
 
             Do While bis < z
                 d = z - bis
-                If (d > 2) Then
-                    d = 2
+                If (d > SEKTIONSLAENGE) Then
+                    d = SEKTIONSLAENGE
                 End If
 
                 Call KuWert(neu, bis + d * 0.5, dqu)
@@ -867,8 +867,8 @@ Public Class SchaftForm
 
             Do While bis < z
                 hoehe = z - bis
-                If (hoehe > 2) Then
-                    hoehe = 2
+                If (hoehe > SEKTIONSLAENGE) Then
+                    hoehe = SEKTIONSLAENGE
                 End If
 
                 Call KuWert(neu, bis + hoehe * 0.5, dufu)
