@@ -314,8 +314,7 @@ Friend Class FormQ03
       g = 0.5
     End If
     ' The normal tails run past both ends, so the quantile is clipped to 0..1 below.
-    ay = CDFNORMInv(Q03, ZmMe, g)          'Quantil der Größe q
-    MwQ03BWIPct = ay
+    MwQ03BWIPct = CDFNORMInv(Q03, ZmMe, g)          'Quantil der Größe q
     If MwQ03BWIPct > 1 Then
       MwQ03BWIPct = 1
     End If
@@ -332,7 +331,7 @@ Friend Class FormQ03
     ' Berechnet den Erwartungswert MwQ03BWI und die StDev von Q03 für D und H
     ' sowie die Wahrscheinlichkeit PctQ03BWI des übergebenen Q03
 
-    Dim a, b, c, dd, e, f, g As Single
+    Dim a, b, c, dd, e, f As Single
     Dim MwQ03 As Single
     Dim HC1, HC2, HC3, HC4, BHD1, BHD2 As Single
     Dim tValue As Single
@@ -388,9 +387,7 @@ Friend Class FormQ03
     ElseIf Q03 > 1 - EisLim Then
       PctQ03BWI = 1
     Else
-      ay = Q03
-      g = CDFNORM(MwQ03, ZmMe, ay)             'Verteilungsfunktion der Normalverteilung
-      PctQ03BWI = g
+      PctQ03BWI = CDFNORM(MwQ03, ZmMe, Q03)             'Verteilungsfunktion der Normalverteilung
     End If
 
   End Sub

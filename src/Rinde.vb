@@ -22,7 +22,7 @@ Public Class Rinde
         ' Relative distance from the top: 1 at the base and 0 at the tip. Example: Hx 1.3 m on a
         ' 30 m tree gives 0.957. Hx above the total height gives a negative value.
         Dim RelativeHoehe As Single = 1.0F - Hx_m / HoeheGesamt_m
-        Dim ReturnD As Single, RindenDicke As Single, Sektion As Integer
+        Dim RindenDicke As Single, Sektion As Integer
         ' Only sections 1 to 3 are chosen. Exactly 0.4 and exactly 0.7 fall into section 2. A
         ' total height of zero with Hx above zero gives minus infinity, which lands in section 3.
         ' Zero over zero gives NaN, which matches neither comparison and lands in section 2.
@@ -45,9 +45,7 @@ Public Class Rinde
         ' No clamping. With D 40 cm the example above returns 38.03 cm. Where the polynomial comes
         ' out negative, as with a negative intercept and a small D, the result is larger than
         ' D_cmmR.
-        ReturnD = D_cmmR - RindenDicke
-
-        Return ReturnD
+        Return D_cmmR - RindenDicke
     End Function
     Public Sub New()
     End Sub

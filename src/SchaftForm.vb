@@ -121,7 +121,7 @@ Public Class SchaftForm
     ''' -0.25, slope 1.0967 * 0.5 + 1.0666 * 0.5 = 1.08165; with D = 30 cm this gives 32.2 cm.
     ''' </summary>
     Private Function FnD005(ByVal SchaftHoehe_m As Single, ByVal Dunten_cm As Single) As Single
-        Dim Absnkpt, bschra, fd005h As Single
+        Dim Absnkpt, bschra As Single
 
         ' The knot rows end at 60 m, and FnSpline returns 0 beyond the last knot, so taller trees
         ' are evaluated just below 60 m.
@@ -132,9 +132,7 @@ Public Class SchaftForm
         Absnkpt = FnSpline(SchaftHoehe_m, imNxk95a, smXk95a, smA95)
         bschra = FnSpline(SchaftHoehe_m, imNxk95b, smXk95b, smB95)
 
-        fd005h = Absnkpt + bschra * Dunten_cm
-
-        FnD005 = fd005h
+        FnD005 = Absnkpt + bschra * Dunten_cm
     End Function
 
     ''' <summary>
@@ -741,16 +739,14 @@ Public Class SchaftForm
     Public Function GetSchaftVolSekVfm(ByVal Derbholzgrenze_cmmR As Single) As Single Implements IfvaSchaftform.GetSchaftVolSekVfm
         Dim d, z, stk, dx, [let] As Single
         Dim neu As Boolean
-        Dim du005 As Single
 
         GetSchaftVolSekVfm = (-1)
-        du005 = Derbholzgrenze_cmmR
         If FlagSetSchaft Then
             If Schaft.Hoehe_m > 0 Then
-                If du005 = 0 Then du005 = 7
+                If Derbholzgrenze_cmmR = 0 Then Derbholzgrenze_cmmR = 7
                 smHurel = 1 - Schaft.H1_m / Schaft.Hoehe_m
                 neu = True
-                Call Hoehen(du005, 0, neu, dx)
+                Call Hoehen(Derbholzgrenze_cmmR, 0, neu, dx)
                 stk = 0
                 z = 0
                 Do While z < dx
@@ -1962,16 +1958,12 @@ Public Class SchaftForm
     ''' outputs are left unchanged before a successful SetSchaft.
     ''' </summary>
     Public Sub Formigkeitszahl(ByVal BaForm As Integer, ByRef FormStufe As Integer, ByRef Formzahl As Single) Implements IfvaSchaftform.Formigkeitszahl
-        Dim d1, ho, Q03, h2, Volumen As Single
+        Dim h2, Volumen As Single
 
 
         If FlagSetSchaft Then
             Dim FormQ03 As New FormQ03
-            d1 = Schaft.D1_cm
-            ho = Schaft.Hoehe_m
-            Q03 = Schaft.Q03
-
-            FormQ03.BDATPctQ03BWI(BaForm, d1, ho, Q03, h2, Volumen, Formzahl)
+            FormQ03.BDATPctQ03BWI(BaForm, Schaft.D1_cm, Schaft.Hoehe_m, Schaft.Q03, h2, Volumen, Formzahl)
             FormStufe = FormQ03.GetFormstufe(Formzahl)
         End If
     End Sub
