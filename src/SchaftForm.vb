@@ -60,7 +60,7 @@ Public Class SchaftForm
     ''' go up), then 4 (40, go down), and returns 3.
     ''' </summary>
     Private Function FnBisekt(ByVal x As Single, ByVal xkn(,) As Single, ByVal iu As Integer, ByVal io As Integer) As Integer
-        Dim front, back, dichte As Integer
+        Dim front, back, mitte As Integer
 
         front = iu
         back = io
@@ -68,12 +68,12 @@ Public Class SchaftForm
         While (back - front >= 2)
 
             ' Int floors the floating quotient, so (3 + 5) / 2 gives 4 and (1 + 4) / 2 gives 2.
-            dichte = Int((front + back) / 2)
+            mitte = Int((front + back) / 2)
 
-            If (x < xkn(Schaft.BaCode, dichte)) Then
-                back = dichte
+            If (x < xkn(Schaft.BaCode, mitte)) Then
+                back = mitte
             Else
-                front = dichte
+                front = mitte
             End If
 
         End While
@@ -144,7 +144,7 @@ Public Class SchaftForm
     Private Function FnDrel(ByVal dm_cm As Single, ByVal hhrel As Single) As Single
         Dim epsi As Single = 0.0001
         Dim regrv(NREGRESSOR) As Single
-        Dim hatsum, a0, a1, a2, a3, hrn2z, hhrel2, hhrel3 As Single
+        Dim hatsum, a0, a1, a2, a3, hrn2z, breite, t As Single
         Dim i, intervall As Integer
 
         hatsum = 0
@@ -163,9 +163,9 @@ Public Class SchaftForm
                 ' Example: hhrel = 0.6 lies in section 3 from 0.5 to 0.7, so t = 0.1 / 0.2 = 0.5
                 ' and 1 - t = 0.5.
                 hrn2z = hhrel - smXK(intervall)
-                hhrel2 = smXK(intervall + 1) - smXK(intervall)
-                hhrel3 = hrn2z / hhrel2
-                hrn2z = 1.0 - hhrel3
+                breite = smXK(intervall + 1) - smXK(intervall)
+                t = hrn2z / breite
+                hrn2z = 1.0 - t
 
                 a0 = smAb(Schaft.BaCode, i, intervall, 1)
                 a1 = smAb(Schaft.BaCode, i, intervall, 2)
@@ -175,7 +175,7 @@ Public Class SchaftForm
                 ' A segment gives a0 + a2 at its left knot (t = 0) and a1 + a3 at its right knot
                 ' (t = 1). Adjacent segments must agree at the shared knot, or the profile jumps
                 ' there.
-                hatsum = hatsum + regrv(i) * (a0 * hrn2z + a1 * hhrel3 + a2 * hrn2z * hrn2z * hrn2z + a3 * hhrel3 * hhrel3 * hhrel3)
+                hatsum = hatsum + regrv(i) * (a0 * hrn2z + a1 * t + a2 * hrn2z * hrn2z * hrn2z + a3 * t * t * t)
 
             Catch ex As System.DivideByZeroException
                 hatsum = 0
@@ -209,7 +209,7 @@ Public Class SchaftForm
     Private Function FnSpline(ByVal x As Single, ByVal nk() As Integer, ByVal xkno(,) As Single, ByVal b(,,) As Single) As Single
         Dim eps, spliw, hrel1 As Single
         Dim bafaxr, sektnr As Integer
-        Dim i As Single
+        Dim t As Single
         Dim front, back As Integer
         Dim flagf As Boolean
 
@@ -226,7 +226,7 @@ Public Class SchaftForm
 
         ElseIf (x < xkno(bafaxr, 1) + eps) Then
 
-            i = 0
+            t = 0
             sektnr = 1
 
         ElseIf (x < xkno(bafaxr, nk(bafaxr)) - eps) Then
@@ -234,11 +234,11 @@ Public Class SchaftForm
             front = 1
             back = nk(bafaxr)
             sektnr = FnBisekt(x, xkno, front, back)
-            i = (x - xkno(bafaxr, sektnr)) / (xkno(bafaxr, sektnr + 1) - xkno(bafaxr, sektnr))
+            t = (x - xkno(bafaxr, sektnr)) / (xkno(bafaxr, sektnr + 1) - xkno(bafaxr, sektnr))
 
         ElseIf (x < xkno(bafaxr, nk(bafaxr)) + eps) Then
 
-            i = 1
+            t = 1
             sektnr = nk(bafaxr) - 1
 
         Else
@@ -247,11 +247,11 @@ Public Class SchaftForm
 
         End If
         If flagf = 0 Then
-            hrel1 = 1 - i
+            hrel1 = 1 - t
 
             ' Same segment form as FnDrel. Example for species 1 in smA95 at x = 5 m: segment 1
             ' runs from 0 to 10 and t = 0.5, so the value is -0.25 * 0.5 + -0.25 * 0.5 = -0.25.
-            spliw = b(bafaxr, sektnr, 1) * hrel1 + b(bafaxr, sektnr, 2) * i + b(bafaxr, sektnr, 3) * hrel1 * hrel1 * hrel1 + b(bafaxr, sektnr, 4) * i * i * i
+            spliw = b(bafaxr, sektnr, 1) * hrel1 + b(bafaxr, sektnr, 2) * t + b(bafaxr, sektnr, 3) * hrel1 * hrel1 * hrel1 + b(bafaxr, sektnr, 4) * t * t * t
         End If
 
         FnSpline = spliw
@@ -715,7 +715,7 @@ Public Class SchaftForm
     ''' search finds no bracket.
     ''' </summary>
     Public Function GetHoeheDerbholzGrenze(ByVal DuDerbholzgrenze_cmmR As Single) As Single Implements IfvaSchaftform.GetHoeheDerbholzGrenze
-        Dim d007 As Single = -1
+        Dim hDerbholz As Single = -1
         Dim neu As Boolean
 
         If FlagSetSchaft Then
@@ -723,11 +723,11 @@ Public Class SchaftForm
                 If DuDerbholzgrenze_cmmR = 0 Then DuDerbholzgrenze_cmmR = 7
                 smHurel = 1 - Schaft.H1_m / Schaft.Hoehe_m
                 neu = True
-                Call Hoehen(DuDerbholzgrenze_cmmR, 0, neu, d007)
+                Call Hoehen(DuDerbholzgrenze_cmmR, 0, neu, hDerbholz)
             End If
         End If
 
-        Return d007
+        Return hDerbholz
 
     End Function
 
@@ -737,7 +737,7 @@ Public Class SchaftForm
     ''' length allowance. Returns -1 before a successful SetSchaft or with Hoehe_m not above 0.
     ''' </summary>
     Public Function GetSchaftVolSekVfm(ByVal Derbholzgrenze_cmmR As Single) As Single Implements IfvaSchaftform.GetSchaftVolSekVfm
-        Dim d, z, stk, dx, [let] As Single
+        Dim d, z, stk, dx, dqu As Single
         Dim neu As Boolean
 
         GetSchaftVolSekVfm = (-1)
@@ -753,8 +753,8 @@ Public Class SchaftForm
                     d = dx - z
                     If (d > SEKTIONSLAENGE) Then d = SEKTIONSLAENGE
 
-                    Call KuWert(neu, z + d * 0.5, [let])
-                    stk = stk + [let] * [let] * d * Math.PI / 40000.0
+                    Call KuWert(neu, z + d * 0.5, dqu)
+                    stk = stk + dqu * dqu * d * Math.PI / 40000.0
                     z = z + d
                 Loop
 
@@ -1958,12 +1958,12 @@ Public Class SchaftForm
     ''' outputs are left unchanged before a successful SetSchaft.
     ''' </summary>
     Public Sub Formigkeitszahl(ByVal BaForm As Integer, ByRef FormStufe As Integer, ByRef Formzahl As Single) Implements IfvaSchaftform.Formigkeitszahl
-        Dim h2, Volumen As Single
+        Dim MwQ03, StDevQ03 As Single
 
 
         If FlagSetSchaft Then
             Dim FormQ03 As New FormQ03
-            FormQ03.BDATPctQ03BWI(BaForm, Schaft.D1_cm, Schaft.Hoehe_m, Schaft.Q03, h2, Volumen, Formzahl)
+            FormQ03.BDATPctQ03BWI(BaForm, Schaft.D1_cm, Schaft.Hoehe_m, Schaft.Q03, MwQ03, StDevQ03, Formzahl)
             FormStufe = FormQ03.GetFormstufe(Formzahl)
         End If
     End Sub
