@@ -154,7 +154,6 @@ Friend Class FormQ03
       ' x = 0 gives Temp1 = 0.5, so the result here is 0.5.
       ANorDF = a1 - Temp1
     End If
-    Exit Function
   End Function
 
   ''' <summary>
